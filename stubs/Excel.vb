@@ -189,7 +189,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
         Friend Function Cell(ByVal row As Integer, ByVal column As Integer) As ExcelCell
             Dim key As Long = CLng(row) * 100000 + column
-            If Not Filled.ContainsKey(key) Then Filled(key) = New ExcelCell With {.Address = ExcelCell.ColumnName(column) & row}
+            If Not Filled.ContainsKey(key) Then Filled(key) = New ExcelCell With {.Row = row, .Address = ExcelCell.ColumnName(column) & row}
             Return Filled(key)
         End Function
 
@@ -220,7 +220,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
         Friend Function Describe() As String
             Dim lines As New List(Of String) From {"Sheet """ & Name & """ (" & Visible.ToString() & ")"}
-            lines.AddRange(From filledCell In Filled.Values Select "  " & filledCell.Describe())
+            lines.AddRange(From filledCell In Filled.Values Group By filledCell.Row Into Cells = Group Select "  " & String.Join("   ", Cells.Select(Function(rowCell) rowCell.Describe())))
             lines.AddRange(From chartObject In Charts.List Select "  " & chartObject.Chart.Describe())
             Return String.Join(Environment.NewLine, lines)
         End Function
@@ -230,6 +230,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
     ''' What the stand-in keeps of one cell.
     ''' </summary>
     Friend Class ExcelCell
+        Public Row As Integer
         Public Address As String
         Public Value As Object
         Public Bold As Object
@@ -464,23 +465,23 @@ Namespace Global.Microsoft.Office.Interop.Excel
 
     ''' <summary>
     ''' The window that Visible opens: each workbook's sheets, with their filled cells and charts.
-    ''' It is filled when the program is next idle, so after the export has run.
+    ''' It is filled on its timer's first tick, so once the code that opened it has run.
     ''' </summary>
     Friend Class ExcelWindow
         Inherits Global.System.Windows.Forms.Form
         Friend ReadOnly App As Application
         Private ReadOnly Contents As New Global.System.Windows.Forms.TextBox With {.Multiline = True, .ReadOnly = True, .WordWrap = False, .Dock = Global.System.Windows.Forms.DockStyle.Fill, .ScrollBars = Global.System.Windows.Forms.ScrollBars.Both}
+        Private WithEvents Filler As New Global.System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
 
         Public Sub New(ByVal app As Application)
             Me.App = app
             Text = "Excel"
-            Size = New Global.System.Drawing.Size(700, 500)
+            Size = New Global.System.Drawing.Size(900, 500)
             Controls.Add(Contents)
-            AddHandler Global.System.Windows.Forms.Application.Idle, AddressOf ShowWorkbooks
         End Sub
 
-        Private Sub ShowWorkbooks(ByVal sender As Object, ByVal e As EventArgs)
-            RemoveHandler Global.System.Windows.Forms.Application.Idle, AddressOf ShowWorkbooks
+        Private Sub ShowWorkbooks() Handles Filler.Tick
+            Filler.Stop()
             Contents.Text = String.Join(Environment.NewLine, From book In App.Workbooks.Books, sheet In book.Worksheets.List Select sheet.Describe())
         End Sub
     End Class
