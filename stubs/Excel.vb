@@ -340,9 +340,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return Target.CellList().First().Bold
             End Get
             Set(ByVal value As Object)
-                For Each cell As ExcelCell In Target.CellList()
-                    cell.Bold = value
-                Next
+                Target.CellList().ToList().ForEach(Sub(cell) cell.Bold = value)
             End Set
         End Property
 
@@ -351,9 +349,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return Target.CellList().First().Color
             End Get
             Set(ByVal value As Object)
-                For Each cell As ExcelCell In Target.CellList()
-                    cell.Color = value
-                Next
+                Target.CellList().ToList().ForEach(Sub(cell) cell.Color = value)
             End Set
         End Property
     End Class
@@ -370,9 +366,7 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Return Target.CellList().First().Fill
             End Get
             Set(ByVal value As Object)
-                For Each cell As ExcelCell In Target.CellList()
-                    cell.Fill = value
-                Next
+                Target.CellList().ToList().ForEach(Sub(cell) cell.Fill = value)
             End Set
         End Property
     End Class
@@ -478,6 +472,11 @@ Namespace Global.Microsoft.Office.Interop.Excel
             Text = "Excel"
             Size = New Global.System.Drawing.Size(900, 500)
             Controls.Add(Contents)
+        End Sub
+
+        Protected Overrides Sub OnFormClosed(ByVal e As Global.System.Windows.Forms.FormClosedEventArgs)
+            Filler.Dispose()
+            MyBase.OnFormClosed(e)
         End Sub
 
         Private Sub ShowWorkbooks() Handles Filler.Tick

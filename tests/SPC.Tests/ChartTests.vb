@@ -11,7 +11,9 @@ Public Class ChartTests
     <Fact>
     Sub EnteredValuesGiveTheLimits()
         Dim form = NewChart()
-        Enter(form, 10, 12, 11)
+        Enter(form, 10, 12)
+        form.txtData.Text = "11"
+        Run(form, "txtData_Keypress", form.txtData, New KeyPressEventArgs(ChrW(Keys.Enter)))
         Assert.Equal({"1", "2", "3"}, Column(form, 1))
         Assert.Equal("Average: 11.00", form.lblAverage.Text)
         Assert.Equal("Average Moving Range: 1.50", form.lblMovingRange.Text)
@@ -38,6 +40,9 @@ Public Class ChartTests
             Assert.Equal({refusal.Value}, Answering(Sub() form.btnAdd.PerformClick()))
             Assert.Equal({"10"}, Column(form, 2))
         Next
+        Dim letter As New KeyPressEventArgs("a"c)
+        Assert.Equal({"Only numbers allowes: You can only type a number into this field"}, Answering(Sub() Run(form, "txtData_Keypress", form.txtData, letter)))
+        Assert.True(letter.Handled)
     End Sub
 
     <Fact>

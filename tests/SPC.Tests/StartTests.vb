@@ -42,7 +42,8 @@ Public Class StartTests
         End Using
         Assert.Contains("Software Activation", shown)
         Assert.DoesNotContain("SPC Analytics", shown)
-        Assert.True(IO.File.Exists(IO.Path.Combine(home, ".config", "SPC Analytics", "chart.mdb")))
+        SPC.Module1.DataFolder = IO.Path.Combine(home, ".config", "SPC Analytics")
+        Assert.Equal(False, New SPC.ActivationClass().ReadRow2(SPC.Module1.MyConnectionString, "select top 1 CPUID from Activation order by ID desc", 1))
     End Sub
 
 End Class
