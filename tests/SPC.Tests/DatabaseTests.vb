@@ -32,4 +32,12 @@ Public Class DatabaseTests
         Assert.Equal("CPU-2", reader.ReadRow2(SPC.Module1.MyConnectionString, NewestCpu, 1))
     End Sub
 
+    <Fact>
+    Sub AnUnreadableDataFileIsReportedNotThrown()
+        ActivationTests.UseNewDataFolder()
+        IO.File.WriteAllText(SPC.Module1.DataFile, "not a database")
+        Dim boxes = Answering(Sub() Call New SPC.TableUpdates().UpdateTables())
+        Assert.StartsWith("Database update: ", Assert.Single(boxes))
+    End Sub
+
 End Class
