@@ -167,7 +167,7 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
                     If line.ChartType = SeriesChartType.StepLine AndAlso corners.Count > 0 Then corners.Add(New PointF(corner.X, corners.Last().Y))
                     corners.Add(corner)
                 Next
-                Using pen As New Pen(If(line.Color.IsEmpty, Color.Black, line.Color), Math.Max(1, line.BorderWidth))
+                Using pen As New Pen(line.LineColour, Math.Max(1, line.BorderWidth))
                     g.DrawLines(pen, corners.ToArray())
                 End Using
             Next
@@ -182,7 +182,7 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
             If Legends.Count = 0 Then Exit Sub
             Dim x As Single = plot.Left
             For Each line As Series In Series
-                Using swatch As New SolidBrush(If(line.Color.IsEmpty, Color.Black, line.Color))
+                Using swatch As New SolidBrush(line.LineColour)
                     g.FillRectangle(swatch, x, plot.Bottom + 44, 12, 12)
                 End Using
                 g.DrawString(line.Name, Font, Brushes.Black, x + 16, plot.Bottom + 43)
@@ -266,6 +266,15 @@ Namespace Global.System.Windows.Forms.DataVisualization.Charting
         Public Property Color As Color
         Public Property ToolTip As String
         Public ReadOnly Property Points As DataPointCollection
+
+        ''' <summary>
+        ''' The colour that the line and its legend entry are drawn in: Color, else black.
+        ''' </summary>
+        Friend ReadOnly Property LineColour As Color
+            Get
+                Return If(Color.IsEmpty, Color.Black, Color)
+            End Get
+        End Property
 
         Public Sub New()
             Points = New DataPointCollection(Me)

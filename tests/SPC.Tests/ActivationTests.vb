@@ -3,13 +3,14 @@ Public Class ActivationTests
     Private Const Key As String = "ABCDE-FGHIJ-KLMNO-PQRST"
 
     ''' <summary>
-    ''' Points the program's data folder at a new, empty folder holding the blank database.
+    ''' Points the program's data folder at a new, empty folder holding the blank database, brought
+    ''' up to date by TableUpdates unless withTables is False.
     ''' </summary>
-    Friend Shared Sub UseNewDataFolder()
+    Friend Shared Sub UseNewDataFolder(Optional ByVal withTables As Boolean = True)
         SPC.Module1.DataFolder = IO.Path.Combine(IO.Path.GetTempPath(), "spc-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(SPC.Module1.DataFolder)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "chart_blank.mdb"), SPC.Module1.DataFile)
-        Call New SPC.TableUpdates().UpdateTables()
+        If withTables Then Call New SPC.TableUpdates().UpdateTables()
     End Sub
 
     <Fact>

@@ -20,9 +20,7 @@ Public Class DatabaseTests
 
     <Fact>
     Sub AMissingFieldIsAddedAndRowsKept()
-        SPC.Module1.DataFolder = IO.Path.Combine(IO.Path.GetTempPath(), "spc-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(SPC.Module1.DataFolder)
-        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "chart_blank.mdb"), SPC.Module1.DataFile)
+        ActivationTests.UseNewDataFolder(withTables:=False)
         SPC.Module1.InsertRow(SPC.Module1.MyConnectionString, "CREATE TABLE Activation (ID COUNTER, ActivationCode TEXT(255), SoftwareKey TEXT(255), HardwareID TEXT(255))")
         SPC.Module1.InsertRow(SPC.Module1.MyConnectionString, "Insert into Activation (ActivationCode, SoftwareKey, HardwareID) values ('old', 'KEY', '1')")
         Call New SPC.TableUpdates().UpdateTables()
