@@ -31,6 +31,9 @@ Public Class frmChart
     Dim x
     Dim NumberOfSplits As Integer = 0
     Dim MySplit1 As Integer = 0
+    ' The entry under the last right-click on the chart. SplitChart makes it MySplit1 only once
+    ' that split is accepted.
+    Dim PendingSplit As Integer = 0
     Dim StartSplit As Integer = 0
     Dim EndSplit As Integer = 0
     ''' <summary>
@@ -81,6 +84,7 @@ Public Class frmChart
             If Module1.AlreadyRunning() = True Then
                 MessageBox.Show("Another instance of the Game Poult Management application is already running.", "Already Running", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Me.Close()
+                Exit Sub
             End If
 
             ' Check for existence of either folder for data files or file with blank
@@ -909,7 +913,7 @@ Public Class frmChart
 
                 ' Get current value in box and take away value of the last item if there is one
                 If lstData.Items.Count <> 0 Then
-                    If Not IsNumeric(lstData.Items(lstData.Items.Count - 1).SubItems(2).Text) - CDbl(MyVar) = 0 Then
+                    If IsNumeric(lstData.Items(lstData.Items.Count - 1).SubItems(2).Text) Then
                         MovingRange = Math.Abs(lstData.Items(lstData.Items.Count - 1).SubItems(2).Text - CDbl(MyVar))
                     End If
                 End If
@@ -1285,13 +1289,15 @@ Public Class frmChart
             cmCtxMenuIterm = cmCtxMenu.Items.Add("Cancel")
             cmCtxMenuIterm.Tag = 2
             AddHandler cmCtxMenuIterm.Click, AddressOf menuChoice
+            ' The menu is disposed once it has closed and its choice has run.
+            AddHandler cmCtxMenu.Closed, Sub() cmCtxMenu.BeginInvoke(New MethodInvoker(AddressOf cmCtxMenu.Dispose))
             cmCtxMenu.Show(Chart1, e.Location)
-            ' This runs after Show because Show returns without waiting for a choice, so MySplit1
-            ' is already set when "Split here" fires. It is set on every right-click, whichever
-            ' item is chosen, and the other handlers treat any nonzero MySplit1 as split mode.
+            ' This runs after Show because Show returns without waiting for a choice, so
+            ' PendingSplit is already set when "Split here" fires. Cancel leaves split mode as it
+            ' was.
             ' CInt rounds to the nearest X value; in single-column mode X values are the 1-based
             ' entry numbers.
-            MySplit1 = CInt(Chart1.ChartAreas(0).AxisX.PixelPositionToValue(e.X))
+            PendingSplit = CInt(Chart1.ChartAreas(0).AxisX.PixelPositionToValue(e.X))
         Catch ex As Exception
             MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             MessageBox.Show("Stack Trace: " & vbNewLine & ex.StackTrace, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -1316,10 +1322,11 @@ Public Class frmChart
 
             ' A split at the last entry would give a final segment of zero rows, and
             ' DoSplitCalculations divides by segment length.
-            If MySplit1 >= lstData.Items.Count Then
+            If PendingSplit >= lstData.Items.Count Then
                 MessageBox.Show("Cannot perform a split on the last entry", "Cannot split", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
+            MySplit1 = PendingSplit
             ' Old strips are cleared because DoSplitCalculations draws one for each boundary.
             Chart1.ChartAreas(0).AxisX.StripLines.Clear()
             UpdateSplitChart()
@@ -1494,7 +1501,7 @@ Public Class frmChart
 
                 ' Get current value in box and take away value of the last item if there is one
                 If lstData.Items.Count <> 0 Then
-                    If Not IsNumeric(lstData.Items(lstData.Items.Count - 1).SubItems(2).Text) - CDbl(MyVar) = 0 Then
+                    If IsNumeric(lstData.Items(lstData.Items.Count - 1).SubItems(2).Text) Then
                         MovingRange = Math.Abs(lstData.Items(lstData.Items.Count - 1).SubItems(2).Text - CDbl(MyVar))
                     End If
                 End If
@@ -1533,6 +1540,8 @@ Public Class frmChart
             Dim xlApp
             xlApp = CreateObject("Excel.Application")
             ExcelInstalled = True
+            xlApp.Quit()
+            releaseObject(xlApp)
         Catch ex As Exception
             ExcelInstalled = False
         End Try

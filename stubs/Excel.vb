@@ -85,6 +85,10 @@ Namespace Global.Microsoft.Office.Interop.Excel
                 Window.Visible = value
             End Set
         End Property
+
+        Public Sub Quit()
+            If Window IsNot Nothing Then Window.Close()
+        End Sub
     End Class
 
     Public Class Workbooks

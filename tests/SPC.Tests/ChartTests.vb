@@ -199,6 +199,25 @@ Public Class ChartTests
         Assert.Equal(20, Points(form, "Upper Control limit (UCL)").Length)
         Assert.StartsWith("UCL: ", form.lblHigh.Text)
         Assert.DoesNotContain("Split", form.lblHigh.Text)
+
+        ' Cancel, and a split refused past the last entry, leave the chart unsplit.
+        RightClick(form, 8)
+        Run(form, "menuChoice", New ToolStripMenuItem("Cancel") With {.Tag = 2}, EventArgs.Empty)
+        Assert.Empty(Answering(Sub() Enter(form, 20)))
+        Assert.Empty(form.Chart1.ChartAreas(0).AxisX.StripLines)
+        RightClick(form, 22)
+        Assert.Equal({"Cannot split: Cannot perform a split on the last entry"}, Answering(Sub() Run(form, "menuChoice", New ToolStripMenuItem("Split here") With {.Tag = 1}, EventArgs.Empty)))
+        Assert.Empty(Answering(Sub() Enter(form, 20)))
+        Assert.Empty(form.Chart1.ChartAreas(0).AxisX.StripLines)
+        Assert.DoesNotContain("Split", form.lblHigh.Text)
+    End Sub
+
+    ''' <summary>
+    ''' A right-click on the chart over the given entry.
+    ''' </summary>
+    Private Shared Sub RightClick(ByVal form As SPC.frmChart, ByVal entry As Integer)
+        Dim x = Enumerable.Range(0, form.Chart1.Width).First(Function(pixel) CInt(form.Chart1.ChartAreas(0).AxisX.PixelPositionToValue(pixel)) = entry)
+        Run(form, "Chart1_MouseUp", form.Chart1, New MouseEventArgs(MouseButtons.Right, 1, x, 200, 0))
     End Sub
 
     ''' <summary>
@@ -207,8 +226,7 @@ Public Class ChartTests
     Friend Shared Function SplitAtEntryFive() As SPC.frmChart
         Dim form = NewChart()
         Enter(form, 10, 11, 10, 12, 11, 20, 21, 19, 22, 20, 21, 20, 19, 22, 21, 20, 20, 21, 19, 20)
-        Dim x = Enumerable.Range(0, form.Chart1.Width).First(Function(pixel) CInt(form.Chart1.ChartAreas(0).AxisX.PixelPositionToValue(pixel)) = 5)
-        Run(form, "Chart1_MouseUp", form.Chart1, New MouseEventArgs(MouseButtons.Right, 1, x, 200, 0))
+        RightClick(form, 5)
         Run(form, "menuChoice", New ToolStripMenuItem("Split here") With {.Tag = 1}, EventArgs.Empty)
         Return form
     End Function
