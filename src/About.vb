@@ -16,7 +16,7 @@ Public Class About
 
     Private Sub About_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        lblVersion.Text = "Version: " & Strings.Left(System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString, 3)
+        lblVersion.Text = "Version: " & System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString(2)
         Me.txtText.BorderStyle = BorderStyle.None
         Me.txtText.BackColor = Me.BackColor
 
