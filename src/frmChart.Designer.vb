@@ -52,7 +52,7 @@ Partial Class frmChart
         Me.lblAverage = New System.Windows.Forms.Label()
         Me.lblConsecutiveAbove = New System.Windows.Forms.Label()
         Me.lblConsecutiveBelow = New System.Windows.Forms.Label()
-        Me.lblConsecutiveIncreasong = New System.Windows.Forms.Label()
+        Me.lblConsecutiveIncreasing = New System.Windows.Forms.Label()
         Me.lblConsecutiveDecreasing = New System.Windows.Forms.Label()
         Me.btnTitle = New System.Windows.Forms.Button()
         Me.btnXAxisTitle = New System.Windows.Forms.Button()
@@ -64,7 +64,7 @@ Partial Class frmChart
         Me.lblBottomMiddleThird = New System.Windows.Forms.Label()
         Me.grpAnalysis = New System.Windows.Forms.GroupBox()
         Me.grpDataTests = New System.Windows.Forms.GroupBox()
-        Me.lblAboveMiddleThird = New System.Windows.Forms.Label()
+        Me.lblInsideMiddleThird = New System.Windows.Forms.Label()
         Me.btnClearSplit = New System.Windows.Forms.Button()
         Me.btnDeleteEntry = New System.Windows.Forms.Button()
         Me.lblAbout = New System.Windows.Forms.LinkLabel()
@@ -339,15 +339,15 @@ Partial Class frmChart
         Me.lblConsecutiveBelow.TabIndex = 16
         Me.lblConsecutiveBelow.Text = "Consecutive below average: False"
         '
-        'lblConsecutiveIncreasong
+        'lblConsecutiveIncreasing
         '
-        Me.lblConsecutiveIncreasong.AutoSize = True
-        Me.lblConsecutiveIncreasong.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblConsecutiveIncreasong.Location = New System.Drawing.Point(7, 44)
-        Me.lblConsecutiveIncreasong.Name = "lblConsecutiveIncreasong"
-        Me.lblConsecutiveIncreasong.Size = New System.Drawing.Size(148, 13)
-        Me.lblConsecutiveIncreasong.TabIndex = 17
-        Me.lblConsecutiveIncreasong.Text = "Consecutive increasing: False"
+        Me.lblConsecutiveIncreasing.AutoSize = True
+        Me.lblConsecutiveIncreasing.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblConsecutiveIncreasing.Location = New System.Drawing.Point(7, 44)
+        Me.lblConsecutiveIncreasing.Name = "lblConsecutiveIncreasing"
+        Me.lblConsecutiveIncreasing.Size = New System.Drawing.Size(148, 13)
+        Me.lblConsecutiveIncreasing.TabIndex = 17
+        Me.lblConsecutiveIncreasing.Text = "Consecutive increasing: False"
         '
         'lblConsecutiveDecreasing
         '
@@ -459,9 +459,9 @@ Partial Class frmChart
         '
         'grpDataTests
         '
-        Me.grpDataTests.Controls.Add(Me.lblAboveMiddleThird)
+        Me.grpDataTests.Controls.Add(Me.lblInsideMiddleThird)
         Me.grpDataTests.Controls.Add(Me.lblConsecutiveDecreasing)
-        Me.grpDataTests.Controls.Add(Me.lblConsecutiveIncreasong)
+        Me.grpDataTests.Controls.Add(Me.lblConsecutiveIncreasing)
         Me.grpDataTests.Controls.Add(Me.lblConsecutiveAbove)
         Me.grpDataTests.Controls.Add(Me.lblConsecutiveBelow)
         Me.grpDataTests.Controls.Add(Me.lblBelowLCL)
@@ -475,15 +475,15 @@ Partial Class frmChart
         Me.grpDataTests.Text = "Data Normality Test Results"
         Me.grpDataTests.Visible = False
         '
-        'lblAboveMiddleThird
+        'lblInsideMiddleThird
         '
-        Me.lblAboveMiddleThird.AutoSize = True
-        Me.lblAboveMiddleThird.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblAboveMiddleThird.Location = New System.Drawing.Point(7, 157)
-        Me.lblAboveMiddleThird.Name = "lblAboveMiddleThird"
-        Me.lblAboveMiddleThird.Size = New System.Drawing.Size(201, 13)
-        Me.lblAboveMiddleThird.TabIndex = 19
-        Me.lblAboveMiddleThird.Text = "Datapoints inside the middle third: Normal"
+        Me.lblInsideMiddleThird.AutoSize = True
+        Me.lblInsideMiddleThird.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblInsideMiddleThird.Location = New System.Drawing.Point(7, 157)
+        Me.lblInsideMiddleThird.Name = "lblInsideMiddleThird"
+        Me.lblInsideMiddleThird.Size = New System.Drawing.Size(201, 13)
+        Me.lblInsideMiddleThird.TabIndex = 19
+        Me.lblInsideMiddleThird.Text = "Datapoints inside the middle third: Normal"
         '
         'btnClearSplit
         '
@@ -639,7 +639,7 @@ Partial Class frmChart
     Friend WithEvents lblAverage As System.Windows.Forms.Label
     Friend WithEvents lblConsecutiveAbove As System.Windows.Forms.Label
     Friend WithEvents lblConsecutiveBelow As System.Windows.Forms.Label
-    Friend WithEvents lblConsecutiveIncreasong As System.Windows.Forms.Label
+    Friend WithEvents lblConsecutiveIncreasing As System.Windows.Forms.Label
     Friend WithEvents lblConsecutiveDecreasing As System.Windows.Forms.Label
     Friend WithEvents btnTitle As System.Windows.Forms.Button
     Friend WithEvents btnXAxisTitle As System.Windows.Forms.Button
@@ -653,7 +653,7 @@ Partial Class frmChart
     Friend WithEvents grpDataTests As System.Windows.Forms.GroupBox
     Friend WithEvents btnClearSplit As System.Windows.Forms.Button
     Friend WithEvents btnDeleteEntry As System.Windows.Forms.Button
-    Friend WithEvents lblAboveMiddleThird As System.Windows.Forms.Label
+    Friend WithEvents lblInsideMiddleThird As System.Windows.Forms.Label
     Friend WithEvents lblAbout As System.Windows.Forms.LinkLabel
     Friend WithEvents btnPasteMultiple As System.Windows.Forms.Button
     Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader

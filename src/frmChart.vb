@@ -126,8 +126,8 @@ Public Class frmChart
             lblConsecutiveBelow.ForeColor = Color.Black
             lblConsecutiveDecreasing.Text = ""
             lblConsecutiveDecreasing.ForeColor = Color.Black
-            lblConsecutiveIncreasong.Text = ""
-            lblConsecutiveIncreasong.ForeColor = Color.Black
+            lblConsecutiveIncreasing.Text = ""
+            lblConsecutiveIncreasing.ForeColor = Color.Black
             lblHigh.Text = ""
             lblLow.Text = ""
             lblMovingRange.Text = ""
@@ -280,8 +280,8 @@ Public Class frmChart
             lblConsecutiveBelow.ForeColor = Color.Black
             lblConsecutiveDecreasing.Text = ""
             lblConsecutiveDecreasing.ForeColor = Color.Black
-            lblConsecutiveIncreasong.Text = ""
-            lblConsecutiveIncreasong.ForeColor = Color.Black
+            lblConsecutiveIncreasing.Text = ""
+            lblConsecutiveIncreasing.ForeColor = Color.Black
             lblHigh.Text = ""
             lblLow.Text = ""
             lblMovingRange.Text = ""
@@ -426,8 +426,8 @@ Public Class frmChart
             lblConsecutiveAbove.ForeColor = Color.Black
             lblConsecutiveBelow.Text = CStr(ConsecutiveEntries) & " consecutive below average: False"
             lblConsecutiveBelow.ForeColor = Color.Black
-            lblConsecutiveIncreasong.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: False"
-            lblConsecutiveIncreasong.ForeColor = Color.Black
+            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: False"
+            lblConsecutiveIncreasing.ForeColor = Color.Black
             lblConsecutiveDecreasing.Text = CStr(ConsecutiveEntries) & " consecutive decreasing entries: False"
             lblConsecutiveDecreasing.ForeColor = Color.Black
             ' Labels are reset to False above and only set to True inside this loop, so one run of
@@ -465,8 +465,8 @@ Public Class frmChart
                     If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(lstData.Items(Count - 1).SubItems(2).Text) Then
                         HigherConsecutive = HigherConsecutive + 1
                         If HigherConsecutive >= ConsecutiveEntries Then
-                            lblConsecutiveIncreasong.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: True"
-                            lblConsecutiveIncreasong.ForeColor = Color.Red
+                            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: True"
+                            lblConsecutiveIncreasing.ForeColor = Color.Red
                         End If
                     Else
                         HigherConsecutive = 0
@@ -530,14 +530,14 @@ Public Class frmChart
             ' Above 72 percent is High, below 64 is Low, and 64 to 72 inclusive is Normal.
             ' Example: 3 of 3 points inside gives 100.00%, which is High.
             If MiddleThirdPercentage > TopMiddleThirdLimit Then
-                lblAboveMiddleThird.Text = "Datapoints inside the middle third: High (" & Format(MiddleThirdPercentage, "0.00") & "%)"
-                lblAboveMiddleThird.ForeColor = Color.Red
+                lblInsideMiddleThird.Text = "Datapoints inside the middle third: High (" & Format(MiddleThirdPercentage, "0.00") & "%)"
+                lblInsideMiddleThird.ForeColor = Color.Red
             ElseIf MiddleThirdPercentage < BottomMiddleThirdLimit Then
-                lblAboveMiddleThird.Text = "Datapoints inside the middle third: Low (" & Format(MiddleThirdPercentage, "0.00") & "%)"
-                lblAboveMiddleThird.ForeColor = Color.Red
+                lblInsideMiddleThird.Text = "Datapoints inside the middle third: Low (" & Format(MiddleThirdPercentage, "0.00") & "%)"
+                lblInsideMiddleThird.ForeColor = Color.Red
             Else
-                lblAboveMiddleThird.Text = "Datapoints inside the middle third: Normal (" & Format(MiddleThirdPercentage, "0.00") & "%)"
-                lblAboveMiddleThird.ForeColor = Color.Black
+                lblInsideMiddleThird.Text = "Datapoints inside the middle third: Normal (" & Format(MiddleThirdPercentage, "0.00") & "%)"
+                lblInsideMiddleThird.ForeColor = Color.Black
             End If
 
             grpAnalysis.Visible = True
@@ -606,8 +606,8 @@ Public Class frmChart
             lblConsecutiveAbove.ForeColor = Color.Black
             lblConsecutiveBelow.Text = CStr(ConsecutiveEntries) & " consecutive below average: False"
             lblConsecutiveBelow.ForeColor = Color.Black
-            lblConsecutiveIncreasong.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: False"
-            lblConsecutiveIncreasong.ForeColor = Color.Black
+            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: False"
+            lblConsecutiveIncreasing.ForeColor = Color.Black
             lblConsecutiveDecreasing.Text = CStr(ConsecutiveEntries) & " consecutive decreasing entries: False"
             lblConsecutiveDecreasing.ForeColor = Color.Black
 
@@ -627,14 +627,14 @@ Public Class frmChart
                 MiddleThirdPercentage = 100
             End If
             If MiddleThirdPercentage > TopMiddleThirdLimit Then
-                lblAboveMiddleThird.Text = "Datapoints inside the middle third: High (" & Format(MiddleThirdPercentage, "0.00") & "%)"
-                lblAboveMiddleThird.ForeColor = Color.Red
+                lblInsideMiddleThird.Text = "Datapoints inside the middle third: High (" & Format(MiddleThirdPercentage, "0.00") & "%)"
+                lblInsideMiddleThird.ForeColor = Color.Red
             ElseIf MiddleThirdPercentage < BottomMiddleThirdLimit Then
-                lblAboveMiddleThird.Text = "Datapoints inside the middle third: Low (" & Format(MiddleThirdPercentage, "0.00") & "%)"
-                lblAboveMiddleThird.ForeColor = Color.Red
+                lblInsideMiddleThird.Text = "Datapoints inside the middle third: Low (" & Format(MiddleThirdPercentage, "0.00") & "%)"
+                lblInsideMiddleThird.ForeColor = Color.Red
             Else
-                lblAboveMiddleThird.Text = "Datapoints inside the middle third: Normal (" & Format(MiddleThirdPercentage, "0.00") & "%)"
-                lblAboveMiddleThird.ForeColor = Color.Black
+                lblInsideMiddleThird.Text = "Datapoints inside the middle third: Normal (" & Format(MiddleThirdPercentage, "0.00") & "%)"
+                lblInsideMiddleThird.ForeColor = Color.Black
             End If
 
             x = 0
@@ -753,8 +753,8 @@ Public Class frmChart
                     If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(lstData.Items(Count - 1).SubItems(2).Text) Then
                         HigherConsecutive = HigherConsecutive + 1
                         If HigherConsecutive >= ConsecutiveEntries Then
-                            lblConsecutiveIncreasong.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: True"
-                            lblConsecutiveIncreasong.ForeColor = Color.Red
+                            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: True"
+                            lblConsecutiveIncreasing.ForeColor = Color.Red
                         End If
                     Else
                         HigherConsecutive = 0
@@ -1094,8 +1094,8 @@ Public Class frmChart
             If lblConsecutiveDecreasing.ForeColor = Color.Red Then
                 ws1.Cells(3, 14).font.color = rgbRed
             End If
-            ws1.Cells(4, 14) = lblConsecutiveIncreasong.Text
-            If lblConsecutiveIncreasong.ForeColor = Color.Red Then
+            ws1.Cells(4, 14) = lblConsecutiveIncreasing.Text
+            If lblConsecutiveIncreasing.ForeColor = Color.Red Then
                 ws1.Cells(4, 14).font.color = rgbRed
             End If
             ws1.Cells(5, 14) = lblConsecutiveAbove.Text
@@ -1114,8 +1114,8 @@ Public Class frmChart
             If lblBelowLCL.ForeColor = Color.Red Then
                 ws1.Cells(8, 14).font.color = rgbRed
             End If
-            ws1.Cells(9, 14) = lblAboveMiddleThird.Text
-            If lblAboveMiddleThird.ForeColor = Color.Red Then
+            ws1.Cells(9, 14) = lblInsideMiddleThird.Text
+            If lblInsideMiddleThird.ForeColor = Color.Red Then
                 ws1.Cells(9, 14).font.color = rgbRed
             End If
 
@@ -1153,15 +1153,15 @@ Public Class frmChart
             firstChartObject.Chart.HasTitle = True
             firstChartObject.Chart.ChartTitle.Text = Chart1.Titles(0).Text
 
-            Dim cha As Microsoft.Office.Interop.Excel.Axis = CType(excelChart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
-            cha.HasTitle = True
-            cha.AxisTitle.Text = Chart1.ChartAreas(0).AxisY.Title
+            Dim valueAxis As Microsoft.Office.Interop.Excel.Axis = CType(excelChart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlValue, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
+            valueAxis.HasTitle = True
+            valueAxis.AxisTitle.Text = Chart1.ChartAreas(0).AxisY.Title
 
-            Dim Value As Microsoft.Office.Interop.Excel.Axis = CType(excelChart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
-            Value.HasTitle = True
-            Value.AxisTitle.Text = Chart1.ChartAreas(0).AxisX.Title
-            Value.CategoryType = Microsoft.Office.Interop.Excel.XlCategoryType.xlTimeScale
-            Value.TickLabelPosition = Microsoft.Office.Interop.Excel.XlTickLabelPosition.xlTickLabelPositionLow
+            Dim categoryAxis As Microsoft.Office.Interop.Excel.Axis = CType(excelChart.Axes(Microsoft.Office.Interop.Excel.XlAxisType.xlCategory, Microsoft.Office.Interop.Excel.XlAxisGroup.xlPrimary), Microsoft.Office.Interop.Excel.Axis)
+            categoryAxis.HasTitle = True
+            categoryAxis.AxisTitle.Text = Chart1.ChartAreas(0).AxisX.Title
+            categoryAxis.CategoryType = Microsoft.Office.Interop.Excel.XlCategoryType.xlTimeScale
+            categoryAxis.TickLabelPosition = Microsoft.Office.Interop.Excel.XlTickLabelPosition.xlTickLabelPositionLow
 
             ' Rows 2–5 become the four series, with names from column A and categories from row 1.
             ' SeriesCollection(1) to (4) are then data, UCL, LCL and Average, matching the
@@ -1234,7 +1234,7 @@ Public Class frmChart
         Chart1.Titles(0).Text = ChartTitle
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnXAxisTitle.Click
+    Private Sub btnXAxisTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnXAxisTitle.Click
         Dim XAxisTitle As String
         XAxisTitle = InputBox("Enter x axis title", "Title", "Chart")
         If Len(XAxisTitle) = 0 Then Exit Sub
@@ -1252,7 +1252,7 @@ Public Class frmChart
     ''' Toggles the LCL between the calculated value and zero and redraws in whichever mode is
     ''' active. The flag persists until Clear.
     ''' </summary>
-    Private Sub btnResetLCL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetLCL.Click
+    Private Sub btnSetLCL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetLCL.Click
         Try
             If LCLSetToZero = False Then
                 btnSetLCL.Text = "Set LCL to actual value"
@@ -1282,13 +1282,13 @@ Public Class frmChart
         Try
             If e.Button <> MouseButtons.Right Then Exit Sub
             Dim cmCtxMenu As New ContextMenuStrip
-            Dim cmCtxMenuIterm As ToolStripItem
-            cmCtxMenuIterm = cmCtxMenu.Items.Add("Split here")
-            cmCtxMenuIterm.Tag = 1
-            AddHandler cmCtxMenuIterm.Click, AddressOf menuChoice
-            cmCtxMenuIterm = cmCtxMenu.Items.Add("Cancel")
-            cmCtxMenuIterm.Tag = 2
-            AddHandler cmCtxMenuIterm.Click, AddressOf menuChoice
+            Dim cmCtxMenuItem As ToolStripItem
+            cmCtxMenuItem = cmCtxMenu.Items.Add("Split here")
+            cmCtxMenuItem.Tag = 1
+            AddHandler cmCtxMenuItem.Click, AddressOf menuChoice
+            cmCtxMenuItem = cmCtxMenu.Items.Add("Cancel")
+            cmCtxMenuItem.Tag = 2
+            AddHandler cmCtxMenuItem.Click, AddressOf menuChoice
             ' The menu is disposed once it has closed and its choice has run.
             AddHandler cmCtxMenu.Closed, Sub() cmCtxMenu.BeginInvoke(New MethodInvoker(AddressOf cmCtxMenu.Dispose))
             cmCtxMenu.Show(Chart1, e.Location)

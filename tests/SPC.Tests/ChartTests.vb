@@ -78,15 +78,15 @@ Public Class ChartTests
 
         form.btnClear.PerformClick()
         Enter(form, 5, 1, 2, 3, 4, 5, 6, 7)
-        Assert.False(Red(form.lblConsecutiveIncreasong))
+        Assert.False(Red(form.lblConsecutiveIncreasing))
         Enter(form, 8)
-        Assert.True(Red(form.lblConsecutiveIncreasong))
+        Assert.True(Red(form.lblConsecutiveIncreasing))
         Assert.False(Red(form.lblConsecutiveDecreasing))
 
         form.btnClear.PerformClick()
         Enter(form, 5, 9, 8, 7, 6, 5, 4, 3, 2)
         Assert.True(Red(form.lblConsecutiveDecreasing))
-        Assert.False(Red(form.lblConsecutiveIncreasong))
+        Assert.False(Red(form.lblConsecutiveIncreasing))
     End Sub
 
     <Fact>
@@ -99,8 +99,8 @@ Public Class ChartTests
         For Each reading In cases
             Dim form = NewChart()
             Enter(form, reading.Value)
-            Assert.Equal("Datapoints inside the middle third: " & reading.Key, form.lblAboveMiddleThird.Text)
-            Assert.Equal(If(reading.Key.StartsWith("Normal"), Color.Black, Color.Red), form.lblAboveMiddleThird.ForeColor)
+            Assert.Equal("Datapoints inside the middle third: " & reading.Key, form.lblInsideMiddleThird.Text)
+            Assert.Equal(If(reading.Key.StartsWith("Normal"), Color.Black, Color.Red), form.lblInsideMiddleThird.ForeColor)
             Assert.Equal("", form.lblError.Text)
         Next
     End Sub

@@ -25,7 +25,7 @@ Public Class ExportTests
         Assert.Equal({"Collected Data", "Upper Control Limit (UCL)", "Lower Control Limit (LCL)", "Average"}, Enumerable.Range(2, 4).Select(Function(index) CStr(data.Cell(index, 1).Value)))
         Assert.Null(data.Cell(1, 23).Value)
 
-        Dim results = {form.lblConsecutiveDecreasing, form.lblConsecutiveIncreasong, form.lblConsecutiveAbove, form.lblConsecutiveBelow, form.lblAboveUCL, form.lblBelowLCL, form.lblAboveMiddleThird}
+        Dim results = {form.lblConsecutiveDecreasing, form.lblConsecutiveIncreasing, form.lblConsecutiveAbove, form.lblConsecutiveBelow, form.lblAboveUCL, form.lblBelowLCL, form.lblInsideMiddleThird}
         Assert.Contains(results, Function(label) label.ForeColor = Color.Red)
         For index As Integer = 0 To 6
             Dim cell = chart.Cell(3 + index, 14)
