@@ -418,42 +418,42 @@ Public Class frmChart
                 ' sigma.
                 LowValue = 0
             End If
-            lblHigh.Text = "UCL: " & CStr(HighValue)
-            lblLow.Text = "LCL: " & CStr(LowValue)
-            lblMovingRange.Text = "Average Moving Range: " & CStr(AverageMovingRange)
-            lblAverage.Text = "Average: " & CStr(Average)
-            lblConsecutiveAbove.Text = CStr(ConsecutiveEntries) & " consecutive above average: False"
+            lblHigh.Text = "UCL: " & HighValue
+            lblLow.Text = "LCL: " & LowValue
+            lblMovingRange.Text = "Average Moving Range: " & AverageMovingRange
+            lblAverage.Text = "Average: " & Average
+            lblConsecutiveAbove.Text = ConsecutiveEntries & " consecutive above average: False"
             lblConsecutiveAbove.ForeColor = Color.Black
-            lblConsecutiveBelow.Text = CStr(ConsecutiveEntries) & " consecutive below average: False"
+            lblConsecutiveBelow.Text = ConsecutiveEntries & " consecutive below average: False"
             lblConsecutiveBelow.ForeColor = Color.Black
-            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: False"
+            lblConsecutiveIncreasing.Text = ConsecutiveEntries & " consecutive increasing entries: False"
             lblConsecutiveIncreasing.ForeColor = Color.Black
-            lblConsecutiveDecreasing.Text = CStr(ConsecutiveEntries) & " consecutive decreasing entries: False"
+            lblConsecutiveDecreasing.Text = ConsecutiveEntries & " consecutive decreasing entries: False"
             lblConsecutiveDecreasing.ForeColor = Color.Black
             ' Labels are reset to False above and only set to True inside this loop, so one run of
             ' ConsecutiveEntries anywhere flags the whole chart.
             For Count = 0 To lstData.Items.Count - 1
                 ' These are strict comparisons, so a value exactly on a limit is not counted.
-                If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(HighValue) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) > HighValue Then
                     OverUCL = OverUCL + 1
                 End If
-                If CDbl(lstData.Items(Count).SubItems(2).Text) < CDbl(LowValue) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) < LowValue Then
                     UnderLCL = UnderLCL + 1
                 End If
                 ' A value equal to the average resets both the above and the below run.
-                If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(Average) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) > Average Then
                     ConsecutiveAboveAverage = ConsecutiveAboveAverage + 1
                     If ConsecutiveAboveAverage >= ConsecutiveEntries Then
-                        lblConsecutiveAbove.Text = CStr(ConsecutiveEntries) & " consecutive above average: True"
+                        lblConsecutiveAbove.Text = ConsecutiveEntries & " consecutive above average: True"
                         lblConsecutiveAbove.ForeColor = Color.Red
                     End If
                 Else
                     ConsecutiveAboveAverage = 0
                 End If
-                If CDbl(lstData.Items(Count).SubItems(2).Text) < CDbl(Average) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) < Average Then
                     ConsecutiveBelowAverage = ConsecutiveBelowAverage + 1
                     If ConsecutiveBelowAverage >= ConsecutiveEntries Then
-                        lblConsecutiveBelow.Text = CStr(ConsecutiveEntries) & " consecutive below average: True"
+                        lblConsecutiveBelow.Text = ConsecutiveEntries & " consecutive below average: True"
                         lblConsecutiveBelow.ForeColor = Color.Red
                     End If
                 Else
@@ -465,7 +465,7 @@ Public Class frmChart
                     If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(lstData.Items(Count - 1).SubItems(2).Text) Then
                         HigherConsecutive = HigherConsecutive + 1
                         If HigherConsecutive >= ConsecutiveEntries Then
-                            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: True"
+                            lblConsecutiveIncreasing.Text = ConsecutiveEntries & " consecutive increasing entries: True"
                             lblConsecutiveIncreasing.ForeColor = Color.Red
                         End If
                     Else
@@ -474,7 +474,7 @@ Public Class frmChart
                     If CDbl(lstData.Items(Count).SubItems(2).Text) < CDbl(lstData.Items(Count - 1).SubItems(2).Text) Then
                         LowerConsecutive = LowerConsecutive + 1
                         If LowerConsecutive >= ConsecutiveEntries Then
-                            lblConsecutiveDecreasing.Text = CStr(ConsecutiveEntries) & " consecutive decreasing entries: True"
+                            lblConsecutiveDecreasing.Text = ConsecutiveEntries & " consecutive decreasing entries: True"
                             lblConsecutiveDecreasing.ForeColor = Color.Red
                         End If
                     Else
@@ -505,8 +505,8 @@ Public Class frmChart
             TopOf3rdMiddle = Format(Average + (AverageMovingRange / 1.128), "0.00")
             BottomOf3rdMiddle = Format(Average - (AverageMovingRange / 1.128), "0.00")
             lblSigma.Text = "Sigma:" & Format(AverageMovingRange / 1.128, "0.00")
-            lblTopMiddleThird.Text = "Top of middle third:" & CStr(TopOf3rdMiddle)
-            lblBottomMiddleThird.Text = "Bottom of middle third:" & CStr(BottomOf3rdMiddle)
+            lblTopMiddleThird.Text = "Top of middle third:" & TopOf3rdMiddle
+            lblBottomMiddleThird.Text = "Bottom of middle third:" & BottomOf3rdMiddle
 
             For Count = 0 To lstData.Items.Count - 1
                 ' The text is compared numerically with the Decimal bounds. Both bounds are
@@ -602,13 +602,13 @@ Public Class frmChart
             Else
                 lblError.Text = ""
             End If
-            lblConsecutiveAbove.Text = CStr(ConsecutiveEntries) & " consecutive above average: False"
+            lblConsecutiveAbove.Text = ConsecutiveEntries & " consecutive above average: False"
             lblConsecutiveAbove.ForeColor = Color.Black
-            lblConsecutiveBelow.Text = CStr(ConsecutiveEntries) & " consecutive below average: False"
+            lblConsecutiveBelow.Text = ConsecutiveEntries & " consecutive below average: False"
             lblConsecutiveBelow.ForeColor = Color.Black
-            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: False"
+            lblConsecutiveIncreasing.Text = ConsecutiveEntries & " consecutive increasing entries: False"
             lblConsecutiveIncreasing.ForeColor = Color.Black
-            lblConsecutiveDecreasing.Text = CStr(ConsecutiveEntries) & " consecutive decreasing entries: False"
+            lblConsecutiveDecreasing.Text = ConsecutiveEntries & " consecutive decreasing entries: False"
             lblConsecutiveDecreasing.ForeColor = Color.Black
 
             NumberOfSplits = 0
@@ -725,25 +725,25 @@ Public Class frmChart
             End If
 
             For Count = StartSplitValue To EndSplitValue - 1
-                If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(HighValue) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) > HighValue Then
                     OverUCL = OverUCL + 1
                 End If
-                If CDbl(lstData.Items(Count).SubItems(2).Text) < CDbl(LowValue) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) < LowValue Then
                     UnderLCL = UnderLCL + 1
                 End If
-                If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(Average) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) > Average Then
                     ConsecutiveAboveAverage = ConsecutiveAboveAverage + 1
                     If ConsecutiveAboveAverage >= ConsecutiveEntries Then
-                        lblConsecutiveAbove.Text = CStr(ConsecutiveEntries) & " consecutive above average: True"
+                        lblConsecutiveAbove.Text = ConsecutiveEntries & " consecutive above average: True"
                         lblConsecutiveAbove.ForeColor = Color.Red
                     End If
                 Else
                     ConsecutiveAboveAverage = 0
                 End If
-                If CDbl(lstData.Items(Count).SubItems(2).Text) < CDbl(Average) Then
+                If CDbl(lstData.Items(Count).SubItems(2).Text) < Average Then
                     ConsecutiveBelowAverage = ConsecutiveBelowAverage + 1
                     If ConsecutiveBelowAverage >= ConsecutiveEntries Then
-                        lblConsecutiveBelow.Text = CStr(ConsecutiveEntries) & " consecutive below average: True"
+                        lblConsecutiveBelow.Text = ConsecutiveEntries & " consecutive below average: True"
                         lblConsecutiveBelow.ForeColor = Color.Red
                     End If
                 Else
@@ -753,7 +753,7 @@ Public Class frmChart
                     If CDbl(lstData.Items(Count).SubItems(2).Text) > CDbl(lstData.Items(Count - 1).SubItems(2).Text) Then
                         HigherConsecutive = HigherConsecutive + 1
                         If HigherConsecutive >= ConsecutiveEntries Then
-                            lblConsecutiveIncreasing.Text = CStr(ConsecutiveEntries) & " consecutive increasing entries: True"
+                            lblConsecutiveIncreasing.Text = ConsecutiveEntries & " consecutive increasing entries: True"
                             lblConsecutiveIncreasing.ForeColor = Color.Red
                         End If
                     Else
@@ -762,7 +762,7 @@ Public Class frmChart
                     If CDbl(lstData.Items(Count).SubItems(2).Text) < CDbl(lstData.Items(Count - 1).SubItems(2).Text) Then
                         LowerConsecutive = LowerConsecutive + 1
                         If LowerConsecutive >= ConsecutiveEntries Then
-                            lblConsecutiveDecreasing.Text = CStr(ConsecutiveEntries) & " consecutive decreasing entries: True"
+                            lblConsecutiveDecreasing.Text = ConsecutiveEntries & " consecutive decreasing entries: True"
                             lblConsecutiveDecreasing.ForeColor = Color.Red
                         End If
                     Else
@@ -1306,8 +1306,7 @@ Public Class frmChart
     End Sub
 
     Private Sub menuChoice(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim tsmItem As ToolStripMenuItem = Nothing
-        tsmItem = CType(sender, ToolStripMenuItem)
+        Dim tsmItem As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         ' Tag 1 is "Split here"; Tag 2, Cancel, does nothing.
         Select Case CInt(tsmItem.Tag)
             Case 1
@@ -1625,7 +1624,7 @@ Public Class frmChart
             ReDim Preserve SplitArray(SplitArray.Length)
             SplitArray(SplitArray.Length - 1) = MySplit1
             Count = 0
-            Dim MyArrayList As System.Collections.ArrayList = New ArrayList
+            Dim MyArrayList As System.Collections.ArrayList
             MyArrayList = CreateObject("System.Collections.ArrayList")
 
             MyArrayList.Clear()
